@@ -52,6 +52,17 @@ Public Class Settings
     Private Shared mShowBalloonTabShortcut As New ShortcutInfo
     Private Shared mThemeName As String = "Default"
 
+    ''' <summary>
+    ''' Raised with the property's name when a setter that a window shows or watches stores a value,
+    ''' and by UIModel.LoadSettings with an empty name for all. WPF refreshes bindings to these
+    ''' Shared properties through this event.
+    ''' </summary>
+    Public Shared Event StaticPropertyChanged As EventHandler(Of System.ComponentModel.PropertyChangedEventArgs)
+
+    Protected Shared Sub OnStaticPropertyChanged(ByVal propertyName As String)
+        RaiseEvent StaticPropertyChanged(Nothing, New System.ComponentModel.PropertyChangedEventArgs(propertyName))
+    End Sub
+
     Shared Property StartupWithWindows() As Boolean
         Get
             Return mStartupWithWindows
@@ -74,6 +85,7 @@ Public Class Settings
         End Get
         Set(ByVal value As Boolean)
             mShowBalloonTab = value
+            OnStaticPropertyChanged("ShowBalloonTab")
         End Set
     End Property
     Shared Property ShowKeyboard() As Boolean
@@ -82,6 +94,7 @@ Public Class Settings
         End Get
         Set(ByVal value As Boolean)
             mShowKeyboard = value
+            OnStaticPropertyChanged("ShowKeyboard")
         End Set
     End Property
     Public Shared Property ClickSoundEnabled() As Boolean
@@ -122,6 +135,7 @@ Public Class Settings
         End Get
         Set(ByVal value As KeyboardLocation)
             mKeyboardLocation = value
+            OnStaticPropertyChanged("KeyboardLocation")
         End Set
     End Property
     Shared Property RotateWithScreen() As Boolean
@@ -138,6 +152,7 @@ Public Class Settings
         End Get
         Set(ByVal value As KeyboardMode)
             mKeyboardMode = value
+            OnStaticPropertyChanged("KeyboardMode")
         End Set
     End Property
     Shared Property CurrentScreenIndex() As Integer
@@ -146,6 +161,7 @@ Public Class Settings
         End Get
         Set(ByVal value As Integer)
             mCurrentScreenIndex = value
+            OnStaticPropertyChanged("CurrentScreenIndex")
         End Set
     End Property
     Shared Property RepeatKeystroke() As Boolean
@@ -186,6 +202,7 @@ Public Class Settings
         End Get
         Set(ByVal value As ShortcutInfo)
             mShowKeyboardShortcut = value
+            OnStaticPropertyChanged("ShowKeyboardShortcut")
         End Set
     End Property
     Shared Property ShowBalloonTabShortcut() As ShortcutInfo
@@ -194,6 +211,7 @@ Public Class Settings
         End Get
         Set(ByVal value As ShortcutInfo)
             mShowBalloonTabShortcut = value
+            OnStaticPropertyChanged("ShowBalloonTabShortcut")
         End Set
     End Property
     Shared Property ThemeName() As String
@@ -202,6 +220,7 @@ Public Class Settings
         End Get
         Set(ByVal value As String)
             mThemeName = value
+            OnStaticPropertyChanged("ThemeName")
         End Set
     End Property
 
