@@ -2,14 +2,22 @@
 // each at its Win32 virtual-key value.
 namespace WindowsInput
 {
-    public enum VirtualKeyCode : ushort
+    public enum VirtualKeyCode
     {
         BACK = 0x08,
         RETURN = 0x0D,
         SHIFT = 0x10,
         SPACE = 0x20,
+        VK_0 = 0x30,
         VK_1 = 0x31,
+        VK_2 = 0x32,
+        VK_3 = 0x33,
         VK_4 = 0x34,
+        VK_5 = 0x35,
+        VK_6 = 0x36,
+        VK_7 = 0x37,
+        VK_8 = 0x38,
+        VK_9 = 0x39,
         VK_A = 0x41,
         VK_B = 0x42,
         VK_C = 0x43,
@@ -36,9 +44,17 @@ namespace WindowsInput
         VK_X = 0x58,
         VK_Y = 0x59,
         VK_Z = 0x5A,
+        OEM_1 = 0xBA,
+        OEM_PLUS = 0xBB,
         OEM_COMMA = 0xBC,
+        OEM_MINUS = 0xBD,
         OEM_PERIOD = 0xBE,
         OEM_2 = 0xBF,
+        OEM_3 = 0xC0,
+        OEM_4 = 0xDB,
+        OEM_5 = 0xDC,
+        OEM_6 = 0xDD,
+        OEM_7 = 0xDE,
         NONAME = 0xFC
     }
 }
