@@ -4,6 +4,8 @@ Partial Public Class Application
     Inherits System.Windows.Application
 
     Protected Overrides Sub OnStartup(ByVal e As StartupEventArgs)
+        ' The settings are read before StartupUri opens the keyboard, so every window starts with them.
+        UIModel.Instance.LoadSettings()
         MyBase.OnStartup(e)
     End Sub
 
