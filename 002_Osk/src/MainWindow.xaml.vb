@@ -33,12 +33,13 @@ Partial Public Class MainWindow
     Public Sub New()
         InitializeComponent()
 
+        mTrayWindow = New TrayWindow()
+        AddHandler mTrayWindow.SizeChanged, AddressOf MainWindow_SizeChanged
         AddHandler UIModel.Instance.ThemeNameChanged, AddressOf UIModel_ThemeNameChanged
         AddHandler Settings.StaticPropertyChanged, AddressOf Settings_StaticPropertyChanged
         UIModel.Instance.LoadTheme()
         ShowLayout()
 
-        mTrayWindow = New TrayWindow()
         ShortcutService.Start(Me)
     End Sub
 
@@ -75,10 +76,22 @@ Partial Public Class MainWindow
     End Sub
 
     ''' <summary>
-    ''' Docks the keyboard at the KeyboardLocation edge of the chosen monitor's working area.
+    ''' Docks the keyboard at the KeyboardLocation edge of the chosen monitor's working area, and the
+    ''' tab beside it on the same edge, its picture turned to face away from that edge.
     ''' </summary>
     Private Sub DockWindows()
         DockWindow(Me, 0)
+
+        Dim location As KeyboardLocation = UIModel.KeyboardLocation
+        If location = KeyboardLocation.Top OrElse location = KeyboardLocation.Bottom Then
+            DockWindow(mTrayWindow, (Me.ActualWidth + mTrayWindow.ActualWidth) / 2)
+        Else
+            DockWindow(mTrayWindow, (Me.ActualHeight + mTrayWindow.ActualHeight) / 2)
+        End If
+
+        ' Left, Top, Right, Bottom
+        Dim angles() As Double = {90, 180, 270, 0}
+        mTrayWindow.Rotate(angles(location))
     End Sub
 
     ''' <summary>

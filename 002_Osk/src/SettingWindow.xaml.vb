@@ -112,5 +112,7 @@ Partial Public Class SettingWindow
         Next
 
         Me.cbClickSoundFile.ItemsSource = themeAudioName
+        Me.cbLocation.ItemsSource = System.Enum.GetValues(GetType(KeyboardLocation))
+        Me.cbMonitor.ItemsSource = System.Windows.Forms.Screen.AllScreens
     End Sub
 End Class

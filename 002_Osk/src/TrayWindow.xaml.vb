@@ -34,14 +34,19 @@ Partial Public Class TrayWindow
     Private Sub UIModel_ThemeNameChanged(ByVal sender As Object, ByVal e As EventArgs)
         Dim path As String
         If UIModel.ShowKeyboard = True Then
-            path = String.Format("{0}\Resources\Themes\Default\DownTab.png", AppDomain.CurrentDomain.BaseDirectory, UIModel.ThemeName)
+            path = String.Format("{0}\Resources\Themes\{1}\DownTab.png", AppDomain.CurrentDomain.BaseDirectory, UIModel.ThemeName)
         Else
-            path = String.Format("{0}\Resources\Themes\Default\UpTab.png", AppDomain.CurrentDomain.BaseDirectory, UIModel.ThemeName)
+            path = String.Format("{0}\Resources\Themes\{1}\UpTab.png", AppDomain.CurrentDomain.BaseDirectory, UIModel.ThemeName)
         End If
 
-        Me.imgSrc.Source = New ImageSourceConverter().ConvertFromString(path)
+        ' SetCurrentValue keeps imgSrc's binding to ShowKeyboard, so later clicks still turn the picture.
+        Me.imgSrc.SetCurrentValue(Image.SourceProperty, New ImageSourceConverter().ConvertFromString(path))
     End Sub
 
+
+    Private Sub TrayWindow_SourceInitialized(ByVal sender As Object, ByVal e As EventArgs) Handles Me.SourceInitialized
+        MainWindow.SetNoActivate(Me)
+    End Sub
 
     Private Sub TrayWindow_Loaded(ByVal sender As Object, ByVal e As RoutedEventArgs) Handles Me.Loaded
         ' The handler is attached on Loaded, so the image follows theme changes only after the
