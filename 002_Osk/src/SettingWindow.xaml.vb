@@ -24,23 +24,25 @@ Partial Public Class SettingWindow
     End Sub
 
 
-    Private Sub txtShowHideKeyboardShortcut_PreviewKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.KeyEventArgs) Handles txtShowHideKeyboardShortcut.KeyDown
+    Private Sub txtShowHideKeyboardShortcut_PreviewKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.KeyEventArgs) Handles txtShowHideKeyboardShortcut.PreviewKeyDown
         ' The key is marked handled so it is not typed into the box as text.
         e.Handled = True
 
         ' A modifier pressed on its own records nothing. The shortcut is taken when a non-modifier
         ' key arrives, together with the modifiers held at that moment.
-        If e.Key = Key.LeftShift OrElse e.Key = Key.RightShift _
-            OrElse e.Key = Key.LeftCtrl OrElse e.Key = Key.RightCtrl _
-            OrElse e.Key = Key.LeftAlt OrElse e.Key = Key.RightAlt _
-            OrElse e.Key = Key.LWin OrElse e.Key = Key.RWin Then
+        ' While Alt is held WPF reports Key.System and puts the real key in SystemKey.
+        Dim pressed As Key = If(e.Key = Key.System, e.SystemKey, e.Key)
+        If pressed = Key.LeftShift OrElse pressed = Key.RightShift _
+            OrElse pressed = Key.LeftCtrl OrElse pressed = Key.RightCtrl _
+            OrElse pressed = Key.LeftAlt OrElse pressed = Key.RightAlt _
+            OrElse pressed = Key.LWin OrElse pressed = Key.RWin Then
             Exit Sub
         End If
 
 
         ' The WPF Key becomes a Win32 virtual-key code, and the held modifiers become
         ' ShortcutModifierKeys. Both casts depend on the enums sharing these numeric values.
-        UIModel.ShowKeyboardShortcut = New ShortcutInfo(CType(KeyInterop.VirtualKeyFromKey(e.Key), ShortcutKey), CType(Keyboard.Modifiers, ShortcutModifierKeys))
+        UIModel.ShowKeyboardShortcut = New ShortcutInfo(CType(KeyInterop.VirtualKeyFromKey(pressed), ShortcutKey), CType(Keyboard.Modifiers, ShortcutModifierKeys))
 
 
     End Sub
@@ -66,17 +68,19 @@ Partial Public Class SettingWindow
         UIModel.ShowBalloonTabShortcut = New ShortcutInfo()
     End Sub
 
-    Private Sub txtShowHideTabShortcut_PreviewKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.KeyEventArgs) Handles txtShowHideTabShortcut.KeyDown
+    Private Sub txtShowHideTabShortcut_PreviewKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Input.KeyEventArgs) Handles txtShowHideTabShortcut.PreviewKeyDown
         e.Handled = True
 
-        If e.Key = Key.LeftShift OrElse e.Key = Key.RightShift _
-            OrElse e.Key = Key.LeftCtrl OrElse e.Key = Key.RightCtrl _
-            OrElse e.Key = Key.LeftAlt OrElse e.Key = Key.RightAlt _
-            OrElse e.Key = Key.LWin OrElse e.Key = Key.RWin Then
+        ' While Alt is held WPF reports Key.System and puts the real key in SystemKey.
+        Dim pressed As Key = If(e.Key = Key.System, e.SystemKey, e.Key)
+        If pressed = Key.LeftShift OrElse pressed = Key.RightShift _
+            OrElse pressed = Key.LeftCtrl OrElse pressed = Key.RightCtrl _
+            OrElse pressed = Key.LeftAlt OrElse pressed = Key.RightAlt _
+            OrElse pressed = Key.LWin OrElse pressed = Key.RWin Then
             Exit Sub
         End If
 
-        UIModel.ShowBalloonTabShortcut = New ShortcutInfo(CType(KeyInterop.VirtualKeyFromKey(e.Key), ShortcutKey), CType(Keyboard.Modifiers, ShortcutModifierKeys))
+        UIModel.ShowBalloonTabShortcut = New ShortcutInfo(CType(KeyInterop.VirtualKeyFromKey(pressed), ShortcutKey), CType(Keyboard.Modifiers, ShortcutModifierKeys))
     End Sub
 
 
