@@ -24,6 +24,13 @@ namespace Osk.Core.Tests
         }
 
         [Fact]
+        public void ShiftKeysAreSentAsTheirOwnShiftKeys()
+        {
+            Assert.Equal(VirtualKeyCode.LSHIFT, KeyMapper.MapKey("LeftShift").Key);
+            Assert.Equal(VirtualKeyCode.RSHIFT, KeyMapper.MapKey("RightShift").Key);
+        }
+
+        [Fact]
         public void EveryDigitIsSentAsItsOwnKey()
         {
             for (int digit = 0; digit <= 9; digit++)

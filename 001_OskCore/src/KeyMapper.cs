@@ -69,8 +69,8 @@ namespace Osk.Core
             mKeyMapper.Add("l", new OskKeyCode(VirtualKeyCode.NONAME, VirtualKeyCode.VK_L));			
             mKeyMapper.Add("L", new OskKeyCode(VirtualKeyCode.SHIFT,VirtualKeyCode.VK_L));
             mKeyMapper.Add("Enter", new OskKeyCode(VirtualKeyCode.NONAME, VirtualKeyCode.RETURN));
-            mKeyMapper.Add("LeftShift", new OskKeyCode(VirtualKeyCode.NONAME, VirtualKeyCode.VK_E));
-            mKeyMapper.Add("RightShift", new OskKeyCode(VirtualKeyCode.NONAME, VirtualKeyCode.VK_E));
+            mKeyMapper.Add("LeftShift", new OskKeyCode(VirtualKeyCode.NONAME, VirtualKeyCode.LSHIFT));
+            mKeyMapper.Add("RightShift", new OskKeyCode(VirtualKeyCode.NONAME, VirtualKeyCode.RSHIFT));
             mKeyMapper.Add("z", new OskKeyCode(VirtualKeyCode.NONAME, VirtualKeyCode.VK_Z));			
             mKeyMapper.Add("Z", new OskKeyCode(VirtualKeyCode.SHIFT,VirtualKeyCode.VK_Z));
             mKeyMapper.Add("x", new OskKeyCode(VirtualKeyCode.NONAME, VirtualKeyCode.VK_X));			

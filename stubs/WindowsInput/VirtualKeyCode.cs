@@ -44,6 +44,8 @@ namespace WindowsInput
         VK_X = 0x58,
         VK_Y = 0x59,
         VK_Z = 0x5A,
+        LSHIFT = 0xA0,
+        RSHIFT = 0xA1,
         OEM_1 = 0xBA,
         OEM_PLUS = 0xBB,
         OEM_COMMA = 0xBC,
