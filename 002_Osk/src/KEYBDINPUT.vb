@@ -8,6 +8,6 @@ Public Structure KEYBDINPUT
     Public wVk As UShort
     Public wScan As UShort
     Public dwFlags As UInteger
-    Public time As Long
-    Public dwExtraInfo As UInteger
+    Public time As UInteger
+    Public dwExtraInfo As IntPtr
 End Structure

@@ -42,7 +42,7 @@ Public Class NumericTextBox
     Protected Overrides Sub OnTextChanged(ByVal e As TextChangedEventArgs)
         ' An empty box counts as 0, which is then clamped, so clearing the box with MinValue 5
         ' puts "5" back.
-        Dim lastValue As Integer = If(String.IsNullOrEmpty(Text), 0, Text)
+        Dim lastValue As Double = If(String.IsNullOrEmpty(Text), 0, Text)
 
         ' Max is applied before Min, so if MinValue exceeds MaxValue the result is always
         ' MinValue. With the defaults, typing 1234 gives 1000.
