@@ -52,7 +52,6 @@ namespace Osk.Core
 
 		public String Serialize(ThemeMap themeMap)
 		{
-			string output = string.Empty;
 			mDoc = new XDocument(mDeclaration);
 
 			mDoc.Add(SerializeThemeMap(themeMap));			
@@ -62,9 +61,8 @@ namespace Osk.Core
 			StringWriter writer = new StringWriter();
 
 			mDoc.Save(writer);
-			output = writer.GetStringBuilder().ToString();
 
-			return output;
+			return writer.GetStringBuilder().ToString();
 		}
 
 		XElement SerializeThemeMap(ThemeMap themeMap)
@@ -154,24 +152,24 @@ namespace Osk.Core
 
 		KeyboardMap DeserializeKeyboardMap(XElement element)
 		{
-			KeyboardMap keyMap = new KeyboardMap();
+			KeyboardMap keyboardMap = new KeyboardMap();
 
-			keyMap.LayoutName = element.Attribute(KEYBOARD_MAP_LAYOUT_NAME_TAG).Value;
-			keyMap.LayoutMode = element.Attribute(KEYBOARD_MAP_LAYOUT_MODE_TAG).Value;
-			keyMap.NormalImageFile = element.Attribute(KEYBOARD_MAP_NORMAL_IMAGE_FILE_TAG).Value;
-			keyMap.CapslockImageFile = element.Attribute(KEYBOARD_MAP_CAPLOCK_IMAGE_FILE_TAG).Value;
-			keyMap.NormalPressedImageFile = element.Attribute(KEYBOARD_MAP_NORMAL_PRESSED_IMAGE_FILE_TAG).Value;
-			keyMap.CapslockPressedImageFile = element.Attribute(KEYBOARD_MAP_CAPLOCK_PRESSED_IMAGE_FILE_TAG).Value;
+			keyboardMap.LayoutName = element.Attribute(KEYBOARD_MAP_LAYOUT_NAME_TAG).Value;
+			keyboardMap.LayoutMode = element.Attribute(KEYBOARD_MAP_LAYOUT_MODE_TAG).Value;
+			keyboardMap.NormalImageFile = element.Attribute(KEYBOARD_MAP_NORMAL_IMAGE_FILE_TAG).Value;
+			keyboardMap.CapslockImageFile = element.Attribute(KEYBOARD_MAP_CAPLOCK_IMAGE_FILE_TAG).Value;
+			keyboardMap.NormalPressedImageFile = element.Attribute(KEYBOARD_MAP_NORMAL_PRESSED_IMAGE_FILE_TAG).Value;
+			keyboardMap.CapslockPressedImageFile = element.Attribute(KEYBOARD_MAP_CAPLOCK_PRESSED_IMAGE_FILE_TAG).Value;
 
 			var elements = element.Elements(KEY_MAP_TAG);
 
 			foreach (XElement keyMapElement in elements)
 			{
 				KeyMap key = DeserializeKeyMap(keyMapElement);
-				keyMap.Keys.Add(key);
+				keyboardMap.Keys.Add(key);
 			}
 
-			return keyMap;
+			return keyboardMap;
 		}
 
 		KeyMap DeserializeKeyMap(XElement element)
