@@ -10,8 +10,7 @@ Public Class TrayBallonShowKeyboardConverter
         ' theme's folder. ThemeName is read at conversion time, so a theme called Blue gives
         ' ...\Resources\Themes\Blue\DownTab.png.
         Dim path As String = If(CBool(value), String.Format("{0}\Resources\Themes\{1}\DownTab.png", AppDomain.CurrentDomain.BaseDirectory, UIModel.ThemeName), String.Format("{0}\Resources\Themes\{1}\UpTab.png", AppDomain.CurrentDomain.BaseDirectory, UIModel.ThemeName))
-        Dim img As ImageSource = CType(New ImageSourceConverter().ConvertFromString(path), ImageSource)
-        Return img
+        Return New ImageSourceConverter().ConvertFromString(path)
     End Function
 
     Public Function ConvertBack(value As Object, targetType As Type, parameter As Object, culture As System.Globalization.CultureInfo) As Object Implements System.Windows.Data.IValueConverter.ConvertBack
